@@ -1,0 +1,15 @@
+Namespace My
+    'アプリケーション フレームワーク: frmStartup をメイン フォームとし、それが閉じたら終了する
+    Partial Friend Class MyApplication
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = False
+            Me.EnableVisualStyles = True
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.UtiKare.frmStartup
+        End Sub
+    End Class
+End Namespace
