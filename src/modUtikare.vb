@@ -484,6 +484,8 @@ Module modUtikare
 
         'DXライブラリの後処理
         EEnd()
+        'スタートアップ画面を閉じてアプリケーションを終える
+        frmStartup.Close()
     End Sub
 
     Sub Title()
