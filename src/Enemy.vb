@@ -11,8 +11,8 @@ Public Class Enemy
 
     Private Shared ReadOnly fSizeW() As Integer = {24, 48, 96}      '幅
     Private Shared ReadOnly fSizeH() As Integer = {32, 64, 128}     '高さ
-    Private Shared ReadOnly fLifes() As Integer = {1, 10, 30}       '倒れるまでに当たる数
-    Private Shared ReadOnly fPtss() As Integer = {100, 1000, 10000} '得点
+    Private Shared ReadOnly fToughness() As Integer = {1, 10, 30}   '倒れるまでに当たる数
+    Private Shared ReadOnly fPoints() As Integer = {100, 1000, 10000} '得点
     Private Shared ReadOnly fWaits() As Integer = {120, 60, 40}     '弾を撃つ間隔
     Private Const SAKEBI_WAIT = 180                                 'ボスの叫びの間隔
 
@@ -135,7 +135,7 @@ Public Class Enemy
 
     '倒されたか（1:倒された）
     Public Function GetBreak() As Integer
-        If fHit >= fLifes(fType) Then
+        If fHit >= fToughness(fType) Then
             Return 1
         End If
         Return 0
@@ -148,7 +148,7 @@ Public Class Enemy
 
     '得点
     Public Function GetPts() As Integer
-        Return fPtss(fType)
+        Return fPoints(fType)
     End Function
 
     '種類（0:リック 1:中ボス 2:ボス）
