@@ -122,7 +122,7 @@ Module modUtikare
         ' once every 10 frames while B is held.
         Dim iWait As Integer = 10
         Dim enemy_time As Integer
-        ' Counts seconds. Each time it reaches zero, the running spawn countdown is cut.
+        ' Counts seconds. Each time it reaches zero, the spawn countdown's restart value is cut.
         Dim oba_level As Integer = 30 'レベル上げまでの時間(Sec)
         Dim level As Integer = 50 'レベル上げ値
         ' The spawn countdown restarts from this value, so with 50 up to two enemies are added
@@ -467,11 +467,10 @@ Module modUtikare
                 oba_level = oba_level - 1
                 If oba_level <= 0 Then
                     oba_level = 30 '次の上昇までのレベル上げ時間数値を戻す
-                    ' This lowers only the countdown now running, to no less than 5; level_s keeps
-                    ' its value.
-                    level = level - 5 'レベル上げ
-                    If level <= 5 Then
-                        level = 5
+                    ' The countdown restarts from 5 frames less each time, down to 5.
+                    level_s = level_s - 5 'レベル上げ
+                    If level_s <= 5 Then
+                        level_s = 5
                     End If
                 End If
             End If
