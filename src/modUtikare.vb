@@ -426,12 +426,15 @@ Module modUtikare
             If Not (oBigBomb Is Nothing) Then
                 oBigBomb.DrawEx()
                 If oBigBomb.GetErase() = 1 Then
-                    ' Karen's HP at this moment becomes the clear bonus in GameClear.
-                    vSaveHP = oKaren.GetHP()
                     oBigBomb = Nothing
-                    f_gmEnd_Exit = 1 '1を代入すればエクジットフラグON
-                    gmEnd_Exit_Brigth = 255
-                    vExit = 2
+                    ' If Karen fell during the explosion, her own explosion ends the round instead.
+                    If Not (oKaren Is Nothing) Then
+                        ' Karen's HP at this moment becomes the clear bonus in GameClear.
+                        vSaveHP = oKaren.GetHP()
+                        f_gmEnd_Exit = 1 '1を代入すればエクジットフラグON
+                        gmEnd_Exit_Brigth = 255
+                        vExit = 2
+                    End If
                 End If
             End If
 

@@ -109,6 +109,8 @@ Public Class GameTests
     Public Sub ARoundEndsInGameOverWhenKarenRunsOutOfHP()
         oEnemy(0) = New Enemy(1, C_LEFT, 0)
         oEnemy(0).SetXY(300, 220)
+        ' The boss has just been destroyed: Karen falls while its explosion plays.
+        oBigBomb = New BigBomb(400, 150)
         EInit()
         Try
             GameMain()
