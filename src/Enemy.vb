@@ -121,9 +121,9 @@ Public Class Enemy
                 aW2 = oShot(aTagen).GetW
                 aH2 = oShot(aTagen).GetH
                 'あたりかどうか
-                If (((aX > aX2) And (aX < aX2 + aW2)) Or
+                If (((aX >= aX2) And (aX < aX2 + aW2)) Or
                     ((aX2 > aX) And (aX2 < aX + aW))) And
-                    (((aY > aY2) And (aY < aY2 + aH2)) Or
+                    (((aY >= aY2) And (aY < aY2 + aH2)) Or
                     ((aY2 > aY) And (aY2 < aY + aH))) Then
                     fHit = fHit + 1
                     CheckHit = aTagen

@@ -140,9 +140,9 @@ Public Class Karen
                 aW2 = oEnemy(aTagen).GetW
                 aH2 = oEnemy(aTagen).GetH
                 'あたりかどうか
-                If (((aX > aX2) And (aX < aX2 + aW2)) Or
+                If (((aX >= aX2) And (aX < aX2 + aW2)) Or
                     ((aX2 > aX) And (aX2 < aX + aW))) And
-                    (((aY > aY2) And (aY < aY2 + aH2)) Or
+                    (((aY >= aY2) And (aY < aY2 + aH2)) Or
                     ((aY2 > aY) And (aY2 < aY + aH))) Then
                     'あたった
                     Call EMPlay(vSHndDamage, DX_PLAYTYPE_BACK)
@@ -190,9 +190,9 @@ Public Class Karen
                 aW2 = oBallet(aTagen).GetW
                 aH2 = oBallet(aTagen).GetH
                 'あたりかどうか
-                If (((aX > aX2) And (aX < aX2 + aW2)) Or
+                If (((aX >= aX2) And (aX < aX2 + aW2)) Or
                     ((aX2 > aX) And (aX2 < aX + aW))) And
-                    (((aY > aY2) And (aY < aY2 + aH2)) Or
+                    (((aY >= aY2) And (aY < aY2 + aH2)) Or
                     ((aY2 > aY) And (aY2 < aY + aH))) Then
                     'あたった
                     Call EMPlay(vSHndDamage, DX_PLAYTYPE_BACK)

@@ -169,9 +169,9 @@ Module modEasyDxlib
 
     ' 角度指定
     Public Function Radian(ByVal inAngle As Integer) As Double
-        ' Converts whole degrees to radians. For example, 90 gives 2 * 3.14157 / 360 * 90 =
-        ' 1.570785. Fractional degrees cannot be passed.
-        Return (2 * 3.14157 / 360) * inAngle
+        ' Converts whole degrees to radians. For example, 90 gives 2 * pi / 360 * 90 =
+        ' 1.5707963. Fractional degrees cannot be passed.
+        Return (2 * Math.PI / 360) * inAngle
     End Function
 
 End Module

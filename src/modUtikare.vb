@@ -597,6 +597,7 @@ Module modUtikare
         EWrite(iX, iY + 80, s, GetColor(0, 0, 0))
 
         s = "TOTAL SCORE:" & Str(vScore)
+        iColorInt = strlenDx(s)
         iWidth = GetDrawStringWidth(s, iColorInt)
         iX = 320 - iWidth / 2
         iY = 240
