@@ -22,7 +22,7 @@ Public Class Karen
         SetSize(24, 32)
         ' fDir also indexes vHndKaren. HP starts at 25, and fOut becomes 1 once HP runs out.
         fDir = 1
-        fHP = 25
+        fHP = HP_MAX
         fOut = 0
     End Sub
 
@@ -61,19 +61,19 @@ Public Class Karen
         aH = GetH()
         ' The position is kept within x 0..640 and y 80..400. For example, y 390 with height 32 is
         ' pulled back to 368.
-        If aX < 0 Then
+        If aX < SCREEN_X Then
             ' たっちゃってたら直す
-            SetX(0)
+            SetX(SCREEN_X)
         End If
-        If aX + aW > 640 Then
+        If aX + aW > SCREEN_X + SCREEN_W Then
             ' たっちゃっているので直す
-            SetX(640 - aW)
+            SetX(SCREEN_X + SCREEN_W - aW)
         End If
-        If aY < 80 Then
-            SetY(80)
+        If aY < SCREEN_Y Then
+            SetY(SCREEN_Y)
         End If
-        If aY + aH > 400 Then
-            SetY(400 - aH)
+        If aY + aH > SCREEN_Y + SCREEN_H Then
+            SetY(SCREEN_Y + SCREEN_H - aH)
         End If
     End Sub
     Public Sub TurnKaren()
@@ -104,7 +104,7 @@ Public Class Karen
         ' dropped, but the sound still plays.
         For aTagens As Integer = 0 To 2
             aAng = aAngle(fDir) + aAngleHos(aTagens)
-            For aTagen As Integer = 0 To 99
+            For aTagen As Integer = 0 To SHOTS_MAX - 1
                 If oShot(aTagen) Is Nothing Then
                     oShot(aTagen) = New Shot(aX, aY, aAng)
                     Exit For
@@ -131,7 +131,7 @@ Public Class Karen
         Dim aTagen As Integer
         Dim aNo As Integer
         CheckHitEnemy = -1
-        For aTagen = 0 To 99
+        For aTagen = 0 To ENEMIES_MAX - 1
             ' 何かが設定されているか?
             If Not (oEnemy(aTagen) Is Nothing) Then
                 ' まずは座標を設定する
@@ -181,7 +181,7 @@ Public Class Karen
         Dim aTagen As Integer
         Dim aNo As Integer
         CheckHitBallet = -1
-        For aTagen = 0 To 99
+        For aTagen = 0 To BALLETS_MAX - 1
             ' 何かが設定されているか?
             If Not (oBallet(aTagen) Is Nothing) Then
                 ' まずは座標を設定する

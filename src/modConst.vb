@@ -3,9 +3,6 @@ Module modConst
     Public Const C_LEFT = 0             '左を向く
     Public Const C_RIGHT = 1            '右を向く
     Public Const SCREEN_X = 0           'スクリーンの原点
-    ''' <summary>
-    ''' SCREEN_Y plus SCREEN_H is 400, the same bottom edge Shot.MoveEx checks as a literal.
-    ''' </summary>
     Public Const SCREEN_Y = 80           'スクリーンの原点
     Public Const SCREEN_W = 640         'スクリーン幅
     Public Const SCREEN_H = 320         'スクリーン高さ
@@ -20,8 +17,5 @@ Module modConst
     Public Const BALLETS_MAX = 100      '敵の弾の最大数
     Public Const BALLET_SPD = 4         '敵の弾のスピード
     Public Const DIFF_UP = 30           '難易度上げ
-    ''' <summary>
-    ''' WriteInfo scales the HP bar with a literal 25, which matches this value.
-    ''' </summary>
     Public Const HP_MAX = 25            'カレンの体力
 End Module

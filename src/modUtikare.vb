@@ -22,14 +22,14 @@ Module modUtikare
     Public vHndEnemy(3) As Integer  '0:リック・デッカード 1:中ボス  2:ボス
     Public vHndBallet As Integer    '弾
     Public vHndSakebi As Integer    '叫び
-    Public oShot(100) As Shot        'ショットオブジェクト用変数
-    Public oEnemy(100) As Enemy      'エネミーオブジェクト用変数
-    Public oBallet(100) As Ballet    'エネミーの弾のオブジェクト用変数
+    Public oShot(SHOTS_MAX) As Shot        'ショットオブジェクト用変数
+    Public oEnemy(ENEMIES_MAX) As Enemy      'エネミーオブジェクト用変数
+    Public oBallet(BALLETS_MAX) As Ballet    'エネミーの弾のオブジェクト用変数
     Public oKarenBomb As Bomb       'カレンの爆破オブジェクト用変数
     Public oBigBomb As BigBomb
 
     Public vHndBomb(6) As Integer   '0:爆破効果
-    Public oBomb(100) As Bomb        '爆破効果オブジェクト用変数
+    Public oBomb(BOMBS_MAX) As Bomb        '爆破効果オブジェクト用変数
 
     '効果音管理変数
     Public vSHndShot As Integer     '0:ショット
@@ -120,11 +120,11 @@ Module modUtikare
         Dim X As Double, Y As Double, i, j, r As Integer
         ' Starting at 10 blocks firing for the first 10 frames. After that FireShot runs at most
         ' once every 10 frames while B is held.
-        Dim iWait As Integer = 10
+        Dim iWait As Integer = RAPID_SPD
         Dim enemy_time As Integer
         ' Counts seconds. Each time it reaches zero, the spawn countdown's restart value is cut.
-        Dim oba_level As Integer = 30 'レベル上げまでの時間(Sec)
-        Dim level As Integer = 50 'レベル上げ値
+        Dim oba_level As Integer = DIFF_UP 'レベル上げまでの時間(Sec)
+        Dim level As Integer = ZAKO_POP 'レベル上げ値
         ' The spawn countdown restarts from this value, so with 50 up to two enemies are added
         ' every 50 frames.
         Dim level_s As Integer = level
@@ -165,7 +165,7 @@ Module modUtikare
             '徐々に黒くする描画処理-----end
             WriteInfo()  'インフォメーション表示
 
-            EDraw(0, 80, vHndBack, 0) '背景描画
+            EDraw(SCREEN_X, SCREEN_Y, vHndBack, 0) '背景描画
 
             'カレンの処理
             X = 0
@@ -177,24 +177,24 @@ Module modUtikare
 
                 '上キー
                 If (Not ((j And PAD_INPUT_UP) = 0)) Then
-                    Y = -4
+                    Y = -KAREN_SPD
                 End If
 
                 '下キー
                 If (Not ((j And PAD_INPUT_DOWN) = 0)) Then
                     ' Down is checked after up and right after left, so when both are held the
                     ' later one wins.
-                    Y = 4
+                    Y = KAREN_SPD
                 End If
 
                 '左キー
                 If (Not ((j And PAD_INPUT_LEFT) = 0)) Then
-                    X = -4
+                    X = -KAREN_SPD
                 End If
 
                 '右キー
                 If (Not ((j And PAD_INPUT_RIGHT) = 0)) Then
-                    X = 4
+                    X = KAREN_SPD
                 End If
 
                 'A(決定)キー
@@ -212,7 +212,7 @@ Module modUtikare
                 If (Not ((j And PAD_INPUT_B) = 0)) Then
                     If iWait <= 0 Then
                         oKaren.FireShot()
-                        iWait = 10
+                        iWait = RAPID_SPD
                     End If
                 End If
 
@@ -225,7 +225,7 @@ Module modUtikare
             End If
 
             'ショットの処理
-            For i = 0 To 99
+            For i = 0 To SHOTS_MAX - 1
                 If Not (oShot(i) Is Nothing) Then
                     oShot(i).MoveEx()
                     If oShot(i).GetOut() = 1 Then
@@ -246,7 +246,7 @@ Module modUtikare
                 If level <= 0 Then
                     level = level_s
                     For i = 1 To 2
-                        For j = 0 To 99
+                        For j = 0 To ENEMIES_MAX - 1
                             If oEnemy(j) Is Nothing Then
                                 ' Once the time is used up, every new enemy gets r = 1.
                                 If vTime <= 0 Then
@@ -269,7 +269,7 @@ Module modUtikare
             ' 10800 a second time.
             If lSeqCnt >= 99999 Then lSeqCnt = 99999
             If (lSeqCnt = 3600 Or lSeqCnt = 7200) And Not (oKaren Is Nothing) And f_gmEnd_Exit = 0 Then '60秒と120秒で中ボス現れる
-                For i = 0 To 99
+                For i = 0 To ENEMIES_MAX - 1
                     If oEnemy(i) Is Nothing Then
                         oEnemy(i) = New Enemy(1, GetRand(1), 1)
                         Exit For
@@ -279,7 +279,7 @@ Module modUtikare
 
             'ボスエネミーの発生
             If lSeqCnt = 10800 Then
-                For i = 0 To 99
+                For i = 0 To ENEMIES_MAX - 1
                     If oEnemy(i) Is Nothing Then
                         oEnemy(i) = New Enemy(2, 0, 1)
                         Exit For
@@ -288,7 +288,7 @@ Module modUtikare
             End If
 
             '敵の処理（移動処理と描画処理）
-            For i = 0 To 99
+            For i = 0 To ENEMIES_MAX - 1
                 If Not (oEnemy(i) Is Nothing) Then
                     oEnemy(i).MoveEx()
                     ' A break reported after MoveEx gets a sound and an explosion but adds no
@@ -296,10 +296,10 @@ Module modUtikare
                     If oEnemy(i).GetBreak() = 1 Then
                         EMPlay(vSHndHit, DX_PLAYTYPE_BACK)
                         'インチャージの断末魔
-                        If vHimeiFlag = 1 Then
+                        If vHimeiFlag = DTRUE Then
                             EMPlay(vSHndRickHimei, DX_PLAYTYPE_BACK)
                         End If
-                        For j = 0 To 99
+                        For j = 0 To BOMBS_MAX - 1
                             If oBomb(j) Is Nothing Then
                                 oBomb(j) = New Bomb(oEnemy(i).GetX(), oEnemy(i).GetY())
                                 Exit For
@@ -317,7 +317,7 @@ Module modUtikare
             Next
 
             '敵とショットとの当たり判定処理
-            For i = 0 To 99
+            For i = 0 To ENEMIES_MAX - 1
                 If Not (oEnemy(i) Is Nothing) Then
                     '敵のカウントをアップ
                     r = oEnemy(i).CheckHit()
@@ -340,10 +340,10 @@ Module modUtikare
                             Else
                                 EMPlay(vSHndHit, DX_PLAYTYPE_BACK)
                                 'インチャージの断末魔
-                                If vHimeiFlag = 1 Then
+                                If vHimeiFlag = DTRUE Then
                                     EMPlay(vSHndRickHimei, DX_PLAYTYPE_BACK)
                                 End If
-                                For s = 0 To 99
+                                For s = 0 To BOMBS_MAX - 1
                                     If oBomb(s) Is Nothing Then
                                         oBomb(s) = New Bomb(oEnemy(i).GetX(), oEnemy(i).GetY())
                                         Exit For
@@ -375,7 +375,7 @@ Module modUtikare
             End If
 
             '敵の弾の処理（移動処理と描画処理）
-            For i = 0 To 99
+            For i = 0 To BALLETS_MAX - 1
                 If Not (oBallet(i) Is Nothing) Then
                     oBallet(i).MoveEx()
                     If oBallet(i).GetOut() = 1 Then
@@ -400,7 +400,7 @@ Module modUtikare
             End If
 
             '爆発の処理（移動処理と描画処理）
-            For i = 0 To 99
+            For i = 0 To BOMBS_MAX - 1
                 If Not (oBomb(i) Is Nothing) Then
                     oBomb(i).DrawEx()
                     If oBomb(i).GetErase() = 1 Then
@@ -469,7 +469,7 @@ Module modUtikare
                 Speed = 60
                 oba_level = oba_level - 1
                 If oba_level <= 0 Then
-                    oba_level = 30 '次の上昇までのレベル上げ時間数値を戻す
+                    oba_level = DIFF_UP '次の上昇までのレベル上げ時間数値を戻す
                     ' The countdown restarts from 5 frames less each time, down to 5.
                     level_s = level_s - 5 'レベル上げ
                     If level_s <= 5 Then
@@ -495,7 +495,7 @@ Module modUtikare
             EClear()
 
             'タイトル
-            EDraw(0, 80, vHndTitle, 0)
+            EDraw(SCREEN_X, SCREEN_Y, vHndTitle, 0)
 
             'SCOREの表示
             EWrite(5, 60, "SCORE", GetColor(255, 0, 0))
@@ -508,7 +508,7 @@ Module modUtikare
             EFlip()
 
             '「ENTER KEY」が押されたら抜ける
-            If 8192 <> (GetJoypadInputState(DX_INPUT_KEY_PAD1) And 8192) Then
+            If PAD_INPUT_10 <> (GetJoypadInputState(DX_INPUT_KEY_PAD1) And PAD_INPUT_10) Then
                 If ProcessMessage() = -1 Then
                     vExit = -1
                     Exit Do
@@ -540,7 +540,7 @@ Module modUtikare
         If Not oKaren Is Nothing Then
             ' The bar is 100 pixels wide. For example, GetHP() of 5 gives (25 - 5) / 25 * 100 = 80
             ' pixels of red. With Karen gone, the red fills the whole bar.
-            iHP = (25 - oKaren.GetHP()) / 25 * 100
+            iHP = (HP_MAX - oKaren.GetHP()) / HP_MAX * 100
         Else
             iHP = 100
         End If
@@ -584,7 +584,7 @@ Module modUtikare
         'ハイスコアの更新
         UpdateHiscore()
         EClear()
-        EDraw(0, 80, vHndClear, 0)
+        EDraw(SCREEN_X, SCREEN_Y, vHndClear, 0)
 
         WriteInfo()  'インフォメーション表示
 
@@ -614,7 +614,7 @@ Module modUtikare
         SetDrawBright(255, 255, 255)
 
         EClear()
-        EDraw(0, 80, vHndOver, 0)
+        EDraw(SCREEN_X, SCREEN_Y, vHndOver, 0)
 
         WriteInfo()  'インフォメーション表示
 
@@ -633,17 +633,17 @@ Module modUtikare
     Sub ObjectClear()
         Dim i As Integer
         'エネミー
-        For i = 0 To 99
+        For i = 0 To ENEMIES_MAX - 1
             oEnemy(i) = Nothing
         Next
 
         'エネミーの弾のオブジェクト用変数
-        For i = 0 To 99
+        For i = 0 To BALLETS_MAX - 1
             oBallet(i) = Nothing
         Next
 
         'ショットオブジェクト用変数
-        For i = 0 To 99
+        For i = 0 To SHOTS_MAX - 1
             oShot(i) = Nothing
         Next
 
@@ -692,8 +692,8 @@ Public Class Shot
 
         ' Out once any edge leaves the play area of x 0 to 640 and y 80 to 400. A shot exactly on
         ' the edge stays.
-        If iX < 0 Or iX + iW > 640 Then fOut = 1
-        If iY < 80 Or iY + iH > 400 Then fOut = 1
+        If iX < SCREEN_X Or iX + iW > SCREEN_X + SCREEN_W Then fOut = 1
+        If iY < SCREEN_Y Or iY + iH > SCREEN_Y + SCREEN_H Then fOut = 1
     End Sub
 
     '描画
@@ -712,8 +712,8 @@ Public Class Shot
         ' The speed is 6 pixels per frame along the angle. Angle 0 gives fVX 6 and fVY 0.
         fRad = Radian(fAngle)
         ' fVXを求める
-        fVX = 6 * Math.Cos(fRad)
+        fVX = SHOT_SPD * Math.Cos(fRad)
         ' fVYを求める
-        fVY = 6 * Math.Sin(fRad)
+        fVY = SHOT_SPD * Math.Sin(fRad)
     End Sub
 End Class
