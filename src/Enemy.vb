@@ -87,9 +87,9 @@ Public Class Enemy
         aX = GetX() + GetW() / 2
         aY = GetY() + GetH() / 2
         aAng = CInt(Math.Atan2(oKaren.GetY() + oKaren.GetH() / 2 - aY, oKaren.GetX() + oKaren.GetW() / 2 - aX) * 180 / Math.PI)
-        For aTagen As Integer = 0 To BALLETS_MAX - 1
-            If oBallet(aTagen) Is Nothing Then
-                oBallet(aTagen) = New Ballet(aX, aY, aAng, pType)
+        For aIndex As Integer = 0 To BALLETS_MAX - 1
+            If oBallet(aIndex) Is Nothing Then
+                oBallet(aIndex) = New Ballet(aX, aY, aAng, pType)
                 Exit For
             End If
         Next
@@ -114,19 +114,19 @@ Public Class Enemy
         aW = GetW()
         aH = GetH()
         CheckHit = -1
-        For aTagen As Integer = 0 To SHOTS_MAX - 1
-            If Not (oShot(aTagen) Is Nothing) Then
-                aX2 = oShot(aTagen).GetX()
-                aY2 = oShot(aTagen).GetY()
-                aW2 = oShot(aTagen).GetW
-                aH2 = oShot(aTagen).GetH
+        For aIndex As Integer = 0 To SHOTS_MAX - 1
+            If Not (oShot(aIndex) Is Nothing) Then
+                aX2 = oShot(aIndex).GetX()
+                aY2 = oShot(aIndex).GetY()
+                aW2 = oShot(aIndex).GetW
+                aH2 = oShot(aIndex).GetH
                 'あたりかどうか
                 If (((aX >= aX2) And (aX < aX2 + aW2)) Or
                     ((aX2 > aX) And (aX2 < aX + aW))) And
                     (((aY >= aY2) And (aY < aY2 + aH2)) Or
                     ((aY2 > aY) And (aY2 < aY + aH))) Then
                     fHit = fHit + 1
-                    CheckHit = aTagen
+                    CheckHit = aIndex
                     Exit For
                 End If
             End If

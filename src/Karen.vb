@@ -102,11 +102,11 @@ Public Class Karen
         ' Three shots are fired at the base angle plus -25, 0 and +25, so facing left gives 155,
         ' 180 and 205. Each shot takes the first free slot of 100. When none is free the shot is
         ' dropped, but the sound still plays.
-        For aTagens As Integer = 0 To 2
-            aAng = aAngle(fDir) + aAngleHos(aTagens)
-            For aTagen As Integer = 0 To SHOTS_MAX - 1
-                If oShot(aTagen) Is Nothing Then
-                    oShot(aTagen) = New Shot(aX, aY, aAng)
+        For aSpread As Integer = 0 To 2
+            aAng = aAngle(fDir) + aAngleHos(aSpread)
+            For aIndex As Integer = 0 To SHOTS_MAX - 1
+                If oShot(aIndex) Is Nothing Then
+                    oShot(aIndex) = New Shot(aX, aY, aAng)
                     Exit For
                 End If
             Next
@@ -128,17 +128,16 @@ Public Class Karen
         aW = 4
         aH = 4
         ' 判定用ループ
-        Dim aTagen As Integer
-        Dim aNo As Integer
+        Dim aIndex As Integer
         CheckHitEnemy = -1
-        For aTagen = 0 To ENEMIES_MAX - 1
+        For aIndex = 0 To ENEMIES_MAX - 1
             ' 何かが設定されているか?
-            If Not (oEnemy(aTagen) Is Nothing) Then
+            If Not (oEnemy(aIndex) Is Nothing) Then
                 ' まずは座標を設定する
-                aX2 = oEnemy(aTagen).GetX()
-                aY2 = oEnemy(aTagen).GetY()
-                aW2 = oEnemy(aTagen).GetW
-                aH2 = oEnemy(aTagen).GetH
+                aX2 = oEnemy(aIndex).GetX()
+                aY2 = oEnemy(aIndex).GetY()
+                aW2 = oEnemy(aIndex).GetW
+                aH2 = oEnemy(aIndex).GetH
                 'あたりかどうか
                 If (((aX >= aX2) And (aX < aX2 + aW2)) Or
                     ((aX2 > aX) And (aX2 < aX + aW))) And
@@ -146,11 +145,10 @@ Public Class Karen
                     ((aY2 > aY) And (aY2 < aY + aH))) Then
                     'あたった
                     Call EMPlay(vSHndDamage, DX_PLAYTYPE_BACK)
-                    aNo = aTagen
-                    CheckHitEnemy = aNo
+                    CheckHitEnemy = aIndex
                     ' Type 0 costs 1 HP. Any other type costs 999, which always empties the 25
                     ' starting HP.
-                    If oEnemy(aTagen).GetEnemyType() = 0 Then
+                    If oEnemy(aIndex).GetEnemyType() = 0 Then
                         fHP = fHP - 1
                     Else
                         fHP = fHP - 999
@@ -178,17 +176,16 @@ Public Class Karen
         aW = 4
         aH = 4
         ' 判定用ループ
-        Dim aTagen As Integer
-        Dim aNo As Integer
+        Dim aIndex As Integer
         CheckHitBallet = -1
-        For aTagen = 0 To BALLETS_MAX - 1
+        For aIndex = 0 To BALLETS_MAX - 1
             ' 何かが設定されているか?
-            If Not (oBallet(aTagen) Is Nothing) Then
+            If Not (oBallet(aIndex) Is Nothing) Then
                 ' まずは座標を設定する
-                aX2 = oBallet(aTagen).GetX()
-                aY2 = oBallet(aTagen).GetY()
-                aW2 = oBallet(aTagen).GetW
-                aH2 = oBallet(aTagen).GetH
+                aX2 = oBallet(aIndex).GetX()
+                aY2 = oBallet(aIndex).GetY()
+                aW2 = oBallet(aIndex).GetW
+                aH2 = oBallet(aIndex).GetH
                 'あたりかどうか
                 If (((aX >= aX2) And (aX < aX2 + aW2)) Or
                     ((aX2 > aX) And (aX2 < aX + aW))) And
@@ -196,10 +193,9 @@ Public Class Karen
                     ((aY2 > aY) And (aY2 < aY + aH))) Then
                     'あたった
                     Call EMPlay(vSHndDamage, DX_PLAYTYPE_BACK)
-                    aNo = aTagen
-                    CheckHitBallet = aNo
+                    CheckHitBallet = aIndex
                     ' Type 3 costs 10 HP and every other type costs 1.
-                    If oBallet(aTagen).GetShotType = 3 Then
+                    If oBallet(aIndex).GetShotType = 3 Then
                         fHP = fHP - 10
                     Else
                         fHP = fHP - 1

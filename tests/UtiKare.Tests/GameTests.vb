@@ -3,8 +3,8 @@ Public Class GameTests
     ' and stops, as on a closed window.
     Public Sub New()
         ObjectClear()
-        For aTagen As Integer = 0 To 99
-            oBomb(aTagen) = Nothing
+        For aIndex As Integer = 0 To BOMBS_MAX - 1
+            oBomb(aIndex) = Nothing
         Next
         oKaren = Nothing
         oKarenBomb = Nothing
@@ -19,9 +19,9 @@ Public Class GameTests
         Assert.Equal(368.0, oKaren.GetY())
 
         oKaren.FireShot()
-        For aTagen As Integer = 0 To 2
-            Assert.Equal(24.0, oShot(aTagen).GetX())
-            oShot(aTagen).MoveEx()
+        For aIndex As Integer = 0 To 2
+            Assert.Equal(24.0, oShot(aIndex).GetX())
+            oShot(aIndex).MoveEx()
         Next
         Assert.True(oShot(0).GetY() < 384)
         Assert.Equal(384.0, oShot(1).GetY())
