@@ -121,13 +121,13 @@ Module modUtikare
         ' Starting at 10 blocks firing for the first 10 frames. After that FireShot runs at most
         ' once every 10 frames while B is held.
         Dim iWait As Integer = RAPID_SPD
-        Dim enemy_time As Integer
+        Dim frame_start As Integer
         ' Counts seconds. Each time it reaches zero, the spawn countdown's restart value is cut.
-        Dim oba_level As Integer = DIFF_UP 'レベル上げまでの時間(Sec)
-        Dim level As Integer = ZAKO_POP 'レベル上げ値
+        Dim level_up_time As Integer = DIFF_UP 'レベル上げまでの時間(Sec)
+        Dim pop_wait As Integer = ZAKO_POP 'レベル上げ値
         ' The spawn countdown restarts from this value, so with 50 up to two enemies are added
         ' every 50 frames.
-        Dim level_s As Integer = level
+        Dim level_s As Integer = pop_wait
         Dim f_gmEnd_Exit As Integer = 0 '画面遷移・ゲーム終了後1秒エクジット フラグ
         Dim gmEnd_Exit_Brigth As Integer 'ゲーム終了後1秒後遷移の輝度変更用
         Dim lSeqCnt As Integer = 0 'シーケンスカウンタ
@@ -137,7 +137,7 @@ Module modUtikare
         ' 180 seconds at 60 frames each is 10800 frames, the same frame count at which the boss
         ' appears.
         vTime = 180
-        Dim Speed As Integer = 60 '制限時間設定数値
+        Dim frames_to_sec As Integer = 60 '制限時間設定数値
 
         '各ゲームオブジェクトの生成
         oKaren = New Karen(320, 240)
@@ -148,7 +148,7 @@ Module modUtikare
         Do
             ' Frame start time. The busy wait near the bottom holds each frame to just over 50/3
             ' ms, about 60 frames per second.
-            enemy_time = GetNowCount()
+            frame_start = GetNowCount()
 
             'メイン処理開始
             EClear() 'クリア
@@ -242,9 +242,9 @@ Module modUtikare
 
             'エネミーの発生
             If Not (oKaren Is Nothing) And f_gmEnd_Exit = 0 Then
-                level = level - 1
-                If level <= 0 Then
-                    level = level_s
+                pop_wait = pop_wait - 1
+                If pop_wait <= 0 Then
+                    pop_wait = level_s
                     For i = 1 To 2
                         For j = 0 To ENEMIES_MAX - 1
                             If oEnemy(j) Is Nothing Then
@@ -455,21 +455,21 @@ Module modUtikare
             UpdateHiscore()
 
             '1/60秒待つ
-            Do Until GetNowCount() - enemy_time > 50 / 3
+            Do Until GetNowCount() - frame_start > 50 / 3
             Loop
 
             '制限時間のカウントダウン処理
-            Speed = Speed - 1
-            ' Every 60 frames one second passes. vTime stops at 0 while Speed restarts at 60.
-            If Speed <= 0 Then
+            frames_to_sec = frames_to_sec - 1
+            ' Every 60 frames one second passes. vTime stops at 0 while frames_to_sec restarts at 60.
+            If frames_to_sec <= 0 Then
                 vTime = vTime - 1
                 If vTime <= 0 Then
                     vTime = 0
                 End If
-                Speed = 60
-                oba_level = oba_level - 1
-                If oba_level <= 0 Then
-                    oba_level = DIFF_UP '次の上昇までのレベル上げ時間数値を戻す
+                frames_to_sec = 60
+                level_up_time = level_up_time - 1
+                If level_up_time <= 0 Then
+                    level_up_time = DIFF_UP '次の上昇までのレベル上げ時間数値を戻す
                     ' The countdown restarts from 5 frames less each time, down to 5.
                     level_s = level_s - 5 'レベル上げ
                     If level_s <= 5 Then
@@ -571,7 +571,7 @@ Module modUtikare
         Dim iX As Integer
         Dim iY As Integer
         Dim iWidth As Integer
-        Dim iColorInt As Integer
+        Dim iLen As Integer
 
         '明るくする
         SetDrawBright(255, 255, 255)
@@ -589,16 +589,16 @@ Module modUtikare
         WriteInfo()  'インフォメーション表示
 
         s = "BONUS " & Str(vSaveHP) & "x" & " 100 = " & Bonus & "pts"
-        iColorInt = strlenDx(s)
-        iWidth = GetDrawStringWidth(s, iColorInt)
+        iLen = strlenDx(s)
+        iWidth = GetDrawStringWidth(s, iLen)
         ' Centers the text on x = 320. For example, a 200 pixel string starts at 220.
         iX = 320 - iWidth / 2
         iY = 240
         EWrite(iX, iY + 80, s, GetColor(0, 0, 0))
 
         s = "TOTAL SCORE:" & Str(vScore)
-        iColorInt = strlenDx(s)
-        iWidth = GetDrawStringWidth(s, iColorInt)
+        iLen = strlenDx(s)
+        iWidth = GetDrawStringWidth(s, iLen)
         iX = 320 - iWidth / 2
         iY = 240
         EWrite(iX, iY + 130, s, GetColor(0, 0, 0))
